@@ -36,6 +36,11 @@ Partial Public Class About
     End Sub
 
     Private Sub lblCredits_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblCredits.Click
-        System.Diagnostics.Process.Start("http://www.renviren.example")
+        ' Mono on Unix hands no URL to the desktop, so xdg-open gets it.
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            System.Diagnostics.Process.Start("xdg-open", "http://www.renviren.example")
+        Else
+            System.Diagnostics.Process.Start("http://www.renviren.example")
+        End If
     End Sub
 End Class

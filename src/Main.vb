@@ -248,29 +248,30 @@ Partial Public Class Main : Inherits System.Windows.Forms.Form
     ''' would land outside it. For example, folder "C:\Out" with entry "..\a.mp3" resolves to
     ''' "C:\a.mp3" and is refused.
     ''' </summary>
-    Private Function ExtractTarget(ByVal folder As String, ByVal entry As String) As String
+    Friend Function ExtractTarget(ByVal folder As String, ByVal entry As String) As String
         Dim Base As String = Path.GetFullPath(folder)
         ' The trailing separator is needed so that a sibling folder such as "C:\Outside\a.mp3"
         ' does not pass the prefix test for "C:\Out".
         If Not Base.EndsWith(Path.DirectorySeparatorChar.ToString()) Then Base &= Path.DirectorySeparatorChar
-        Dim Target As String = Path.GetFullPath(folder & "\" & entry)
+        Dim Target As String = Path.GetFullPath(folder & Path.DirectorySeparatorChar & entry)
         ' Windows paths are case-insensitive, so the prefix test ignores case.
         If Not Target.StartsWith(Base, StringComparison.OrdinalIgnoreCase) Then Return Nothing
         Return Target
     End Function
 
     ''' <summary>
-    ''' Returns the text after the last backslash. For example, "C:\a\b.mp3" has backslashes at
-    ''' positions 3 and 5, so LastPos becomes 6 and the result is "b.mp3". It expects at least
-    ''' one backslash, which the full paths from the file dialog contain.
+    ''' Returns the text after the last directory separator ("\" on Windows, "/" on Unix). For
+    ''' example, "C:\a\b.mp3" has backslashes at positions 3 and 5, so LastPos becomes 6 and the
+    ''' result is "b.mp3". It expects at least one separator, which the full paths from the file
+    ''' dialog contain.
     ''' </summary>
-    Private Function FileNameFromPath(ByVal filename As String) As String
+    Friend Function FileNameFromPath(ByVal filename As String) As String
         Dim CurPos As Integer = 1
         Dim LastPos As Integer
         Do
-            ' InStr is 1-based. Adding 1 moves the search past the backslash just found, and
+            ' InStr is 1-based. Adding 1 moves the search past the separator just found, and
             ' leaves LastPos on the first character after it.
-            CurPos = InStr(CurPos, filename, "\", CompareMethod.Text)
+            CurPos = InStr(CurPos, filename, Path.DirectorySeparatorChar, CompareMethod.Text)
             If CurPos <> 0 Then
                 CurPos = CurPos + 1
                 LastPos = CurPos
@@ -295,6 +296,13 @@ Partial Public Class Main : Inherits System.Windows.Forms.Form
                 ' failure to start it shows the missing-file message.
                 .StartInfo.FileName = "Mp3 Paker.chm"
                 .StartInfo.WindowStyle = ProcessWindowStyle.Maximized
+                ' Mono on Unix hands no document to the desktop, so xdg-open gets the full path.
+                If Environment.OSVersion.Platform = PlatformID.Unix Then
+                    .StartInfo.FileName = Path.Combine(Application.StartupPath, .StartInfo.FileName)
+                    If Not File.Exists(.StartInfo.FileName) Then Throw New FileNotFoundException(.StartInfo.FileName)
+                    .StartInfo.Arguments = """" & .StartInfo.FileName & """"
+                    .StartInfo.FileName = "xdg-open"
+                End If
                 .Start()
             End With
         Catch

@@ -94,7 +94,7 @@ ErrorHandler:
 
         If PAKValid(FilePAK) Then
 
-            Dim FN As Object = FreeFile()
+            Dim FN As Integer = FreeFile()
             FileOpen(FN, FilePAK, OpenMode.Binary)
             ' On an empty archive the first data starts right after the 10-byte header, at
             ' position 11.
@@ -211,7 +211,7 @@ noadd:
                         Application.DoEvents()
                         Do
                             loop1 = loop1 + 1000000
-                            If loop1 + 999999 > ItemLen Then
+                            If loop1 + 1000000 > ItemLen Then
                                 Application.DoEvents()
                                 Temp = New String(Chr(0), ItemLen - loop1)
                             Else
@@ -248,7 +248,7 @@ noadd:
         If FileExist(FileName) Then
             Exit Function
         End If
-        Dim FN As Object = FreeFile()
+        Dim FN As Integer = FreeFile()
         FileOpen(FN, FileName, OpenMode.Binary)
         FilePut(FN, Header, 1)
         ' Writes 0 at byte 7 to mark an empty list, which gives a 10-byte file.
