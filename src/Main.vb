@@ -28,7 +28,8 @@ Partial Public Class Main : Inherits System.Windows.Forms.Form
 
     ''' <summary>
     ''' Holds the path of the current archive. It stays Nothing until New, Open or Add succeeds,
-    ''' and Add and both extract handlers check it first.
+    ''' goes back to Nothing when New or Open fails, and Add and both extract handlers check it
+    ''' first.
     ''' </summary>
     Private PakedFile As String = Nothing
 
@@ -50,12 +51,11 @@ Partial Public Class Main : Inherits System.Windows.Forms.Form
                 Status.Text = "Creating new Paked File ... "
                 Dim Paker As PakFileClass = New PakFileClass
                 With Paker
-                    .PAKCreate(SaveAs.FileName)
+                    If .PAKCreate(SaveAs.FileName) Then PakedFile = SaveAs.FileName Else PakedFile = Nothing
                     lstPakList.Items.Clear()
                 End With
                 Paker = Nothing
-                PakedFile = SaveAs.FileName
-                Status.Text = "Paked File Created. Ready ... "
+                If PakedFile <> Nothing Then Status.Text = "Paked File Created. Ready ... " Else Status.Text = "Paked File Creation Failed!"
             Else
                 Status.Text = "Ready ... "
             End If
@@ -80,11 +80,10 @@ Partial Public Class Main : Inherits System.Windows.Forms.Form
                 Status.Text = "Reading Paked File"
                 Dim Paker As PakFileClass = New PakFileClass
                 With Paker
-                    .PAKOpen(OpenF.FileName, lstPakList)
+                    If .PAKOpen(OpenF.FileName, lstPakList) Then PakedFile = OpenF.FileName Else PakedFile = Nothing
                 End With
                 Paker = Nothing
-                PakedFile = OpenF.FileName
-                Status.Text = "Paked File Read. Ready ... "
+                If PakedFile <> Nothing Then Status.Text = "Paked File Read. Ready ... " Else Status.Text = "Error Reading Paked File!"
             Else
                 Status.Text = "Ready ... "
             End If
@@ -130,26 +129,30 @@ Partial Public Class Main : Inherits System.Windows.Forms.Form
             With OpenN
                 .Multiselect = True
                 .Title = "Add File(s) ... "
-                .Filter = "MP3|*.*|All Files|*.*"
+                .Filter = "MP3|*.mp3|All Files|*.*"
                 .ShowDialog()
             End With
             If OpenN.FileNames.Length <> 0 Then
                 Dim Tmp As Integer
+                Dim Errors As Boolean = False
                 Status.Text = "Adding File(s) To Paked File ... "
                 ' Lets the status text repaint before the add loop holds the UI thread.
                 System.Windows.Forms.Application.DoEvents()
                 Dim Paker As PakFileClass = New PakFileClass
                 For Tmp = 0 To UBound(OpenN.FileNames)
                     ' Each file is stored under its bare file name, not its full path.
-                    Paker.PAKAdd(PakedFile, OpenN.FileNames(Tmp), FileNameFromPath(OpenN.FileNames(Tmp)), lstPakList)
+                    If Not Paker.PAKAdd(PakedFile, OpenN.FileNames(Tmp), FileNameFromPath(OpenN.FileNames(Tmp)), lstPakList) Then Errors = True
                 Next
                 Paker = Nothing
-                Status.Text = "File(s) Added Successfully. Ready ... "
+                If Errors = False Then Status.Text = "File(s) Added Successfully. Ready ... " Else Status.Text = "Error Adding File(s)!"
             Else
                 Status.Text = "Ready ... "
             End If
         Catch
             Status.Text = "Error Adding File(s)!"
+        Finally
+            ' OpenF is already Nothing when it was released after the archive was opened.
+            If OpenF IsNot Nothing Then OpenF.Dispose()
             OpenN.Dispose()
             OpenN = Nothing
         End Try
@@ -181,9 +184,11 @@ Partial Public Class Main : Inherits System.Windows.Forms.Form
                     ' OrElse stops at a Nothing target, so PAKExtract is never called with a
                     ' path outside the chosen folder.
                     If Target Is Nothing OrElse Not Paker.PAKExtract(PakedFile, lstPakList.SelectedItem, Target) Then
+                        Status.Text = "Error Extracting File!"
                         MessageBox.Show("An error occur when trying to extract the file(s)", Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Stop)
+                    Else
+                        Status.Text = "File Extracted Successfully. Ready ... "
                     End If
-                    Status.Text = "File Extracted Successfully. Ready ... "
                 Catch ex As Exception
                     Status.Text = "Error Extracting File!"
                     MessageBox.Show("An error occur when trying to extract the file(s)", Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Stop)
@@ -220,6 +225,7 @@ Partial Public Class Main : Inherits System.Windows.Forms.Form
                     Dim Target As String = ExtractTarget(FolderX.SelectedPath, lstPakList.Items(Count))
                     If Target Is Nothing OrElse Not Paker.PAKExtract(PakedFile, lstPakList.Items(Count), Target) Then
                         MessageBox.Show("An error occur when trying to extract the file(s)", Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Stop)
+                        Errors = True
                     End If
                 Catch es As Exception
                     MessageBox.Show(es.ToString, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Stop)
@@ -228,13 +234,12 @@ Partial Public Class Main : Inherits System.Windows.Forms.Form
                 End Try
             Next
             Paker = Nothing
+            If Errors = False Then Status.Text = "Extracted All Files From Pake File. Ready ... " Else Status.Text = "Error Extracting Files From Paked File!"
         Else
             Status.Text = "Ready ... "
         End If
-        If Errors = False Then Status.Text = "Extracted All Files From Pake File. Ready ... " Else Status.Text = "Error Extracting Files From Paked File!"
         FolderX.Dispose()
         FolderX = Nothing
-        Status.Text = "Ready"
     End Sub
 
     Private Sub mnuFileExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFileExit.Click

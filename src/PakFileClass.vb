@@ -58,15 +58,13 @@ Public Class PakFileClass
         FileClose(FN)
         Exit Function
 ErrorHandler:
-        ' Only error 5 is reported. Any other error returns False silently.
-        If Err.Number = 5 Then
+        ' Every read error is reported, returns False and closes the archive.
+        If Err.Number <> 0 Then
             PAKOpen = False
             PAKFile = ""
             lstAny.Items.Clear()
             MessageBox.Show("An error occur when trying to read file!", System.Windows.Forms.Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
             FileClose(FN)
-        Else
-
         End If
     End Function
     Private Function PAKValid(ByRef PAKFileName As String) As Boolean
@@ -86,15 +84,17 @@ ErrorHandler:
         FileClose(FN)
     End Function
     Public Function PAKAdd(ByRef FilePAK As String, ByRef FileADD As String, ByRef NameADD As String, ByRef lstAny As System.Windows.Forms.ListBox) As Boolean
+        Dim FN As Integer, file As Object
         On Error GoTo noadd
         ' NameADD is ByRef, so the caller's string also keeps this trailing NUL.
         NameADD = NameADD & Chr(0)
 
-        If Not FileExist(FilePAK) Or Not FileExist(FileADD) Then Exit Function
+        ' Open and Extract read a name and its NUL from 255 bytes, so a longer name is refused.
+        If Not FileExist(FilePAK) Or Not FileExist(FileADD) Or Len(NameADD) > 255 Then Exit Function
 
         If PAKValid(FilePAK) Then
 
-            Dim FN As Integer = FreeFile()
+            FN = FreeFile()
             FileOpen(FN, FilePAK, OpenMode.Binary)
             ' On an empty archive the first data starts right after the 10-byte header, at
             ' position 11.
@@ -110,7 +110,7 @@ ErrorHandler:
             End If
             Dim StartFile As Integer = FileListStart
             Dim LenFile As Integer = FileLen(FileADD)
-            Dim file As Object = FreeFile()
+            file = FreeFile()
             Dim loop1 As Object
             Dim Str As String
             Application.DoEvents()
@@ -160,9 +160,15 @@ ErrorHandler:
         lstAny.Items.Add(Left(NameADD, Len(NameADD) - 1))
         Exit Function
 noadd:
+        ' Closes whichever of the two files was taken before the error. FileClose(0) would close
+        ' every open file, so an unset number is skipped.
+        If FN <> 0 Then FileClose(FN)
+        If file IsNot Nothing Then FileClose(file)
         Exit Function
     End Function
     Public Function PAKExtract(ByRef PAKFile As String, ByRef FileToExtract As String, ByRef DestinationFile As String) As Boolean
+        Dim FN As Integer, Dest As Integer
+        On Error GoTo noext
         ' FileExist treats a zero-length file as missing, so an empty destination file is
         ' overwritten.
         If Not FileExist(PAKFile) Or FileExist(DestinationFile) Then
@@ -170,7 +176,6 @@ noadd:
             Exit Function
         End If
         If PAKValid(PAKFile) Then
-            Dim FN As Integer
             FN = FreeFile()
             FileOpen(FN, PAKFile, OpenMode.Binary)
             FileGet(FN, FileListStart, 7)
@@ -180,7 +185,6 @@ noadd:
             Dim Str As String
             Dim l As Long
             Dim Temp As String
-            Dim Dest As Integer
             Dim loop1 As Integer
             Do
                 FileGet(FN, ItemStart, FileListStart)
@@ -239,6 +243,14 @@ noadd:
         Else
             PAKExtract = False
         End If
+        Exit Function
+noext:
+        ' A destination that cannot be opened or written lands here: the files taken are closed,
+        ' skipping an unset number as FileClose(0) would close every open file, and the caller
+        ' sees False.
+        If FN <> 0 Then FileClose(FN)
+        If Dest <> 0 Then FileClose(Dest)
+        PAKExtract = False
     End Function
     Public Function PAKCreate(ByRef FileName As String) As Boolean
         On Error GoTo nocre

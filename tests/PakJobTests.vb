@@ -57,6 +57,18 @@ Public Class PakJobTests
     End Sub
 
     <Fact>
+    Public Sub Add_RefusesALongNameOrALockedFileAndKeepsTheArchiveUsable()
+        Dim One As String = MakeFile("one.mp3", 256)
+        PakFiles()
+        Assert.False(Paker.PAKAdd(Pak, One, New String("a"c, 255), List))
+        Using Lock As New FileStream(One, FileMode.Open, FileAccess.Read, FileShare.None)
+            Assert.False(Paker.PAKAdd(Pak, One, "one.mp3", List))
+        End Using
+        Assert.True(Paker.PAKAdd(Pak, One, "one.mp3", List))
+        Assert.True(New PakFileClass().PAKOpen(Pak, New ListBox))
+    End Sub
+
+    <Fact>
     Public Sub Open_ListsTheEntriesOfAnArchive()
         PakFiles(MakeFile("one.mp3", 256), MakeFile("two.mp3", 300))
         Dim Fresh As New ListBox
@@ -93,12 +105,15 @@ Public Class PakJobTests
     End Sub
 
     <Fact>
-    Public Sub Extract_RefusesAnExistingFileAndANameOutsideTheFolder()
+    Public Sub Extract_RefusesAnExistingFileAMissingFolderAndANameOutsideTheFolder()
         PakFiles(MakeFile("one.mp3", 256))
+        Assert.False(Paker.PAKExtract(Pak, "one.mp3", Path.Combine(Out, "missing", "one.mp3")))
         Dim Existing As String = Path.Combine(Out, "one.mp3")
         File.WriteAllText(Existing, "keep")
         Assert.False(Paker.PAKExtract(Pak, "one.mp3", Existing))
         Assert.Equal("keep", File.ReadAllText(Existing))
+        ' The archive was released after the missing folder, so it can be added to.
+        Assert.True(Paker.PAKAdd(Pak, Path.Combine(Work, "one.mp3"), "two.mp3", List))
         Assert.Null(MainForm.ExtractTarget(Out, ".." & Path.DirectorySeparatorChar & "one.mp3"))
     End Sub
 End Class
