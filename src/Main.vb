@@ -1,12 +1,3 @@
-#Region "Imports"
-Imports Microsoft.VisualBasic
-Imports System
-Imports System.Windows.Forms
-Imports System.Drawing
-Imports System.IO
-#End Region
-
-#Region "Main"
 Partial Public Class Main : Inherits System.Windows.Forms.Form
 
     ''' <summary>
@@ -315,5 +306,3 @@ Partial Public Class Main : Inherits System.Windows.Forms.Form
         End Try
     End Sub
 End Class
-
-#End Region
