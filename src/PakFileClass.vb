@@ -183,7 +183,6 @@ noadd:
             Dim ItemStart As Integer
             Dim ItemLen As Integer
             Dim Str As String
-            Dim l As Long
             Dim Temp As String
             Dim loop1 As Integer
             Do
@@ -222,10 +221,8 @@ noadd:
                                 Application.DoEvents()
                                 Temp = New String(Chr(0), 1000000)
                             End If
-                            l = loop1 + ItemStart
-                            FileGet(FN, Temp, l)
-                            l = loop1 + 1
-                            FilePut(Dest, Temp, l)
+                            FileGet(FN, Temp, loop1 + ItemStart)
+                            FilePut(Dest, Temp, loop1 + 1)
                         Loop While loop1 + 999999 < ItemLen
                     Else
                         Temp = New String(Chr(0), ItemLen)
