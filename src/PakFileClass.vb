@@ -84,7 +84,7 @@ ErrorHandler:
         FileClose(FN)
     End Function
     Public Function PAKAdd(ByRef FilePAK As String, ByRef FileADD As String, ByRef NameADD As String, ByRef lstAny As System.Windows.Forms.ListBox) As Boolean
-        Dim FN As Integer, file As Object
+        Dim FN As Integer, file As Integer
         On Error GoTo noadd
         ' NameADD is ByRef, so the caller's string also keeps this trailing NUL.
         NameADD = NameADD & Chr(0)
@@ -163,7 +163,7 @@ noadd:
         ' Closes whichever of the two files was taken before the error. FileClose(0) would close
         ' every open file, so an unset number is skipped.
         If FN <> 0 Then FileClose(FN)
-        If file IsNot Nothing Then FileClose(file)
+        If file <> 0 Then FileClose(file)
         Exit Function
     End Function
     Public Function PAKExtract(ByRef PAKFile As String, ByRef FileToExtract As String, ByRef DestinationFile As String) As Boolean
